@@ -29,8 +29,8 @@ Public Class GZippedXml
         Dim enc As New Text.UTF8Encoding()
         Dim xmlText As String = enc.GetString(all)
         ' The zero-byte tail decodes to NUL characters. They are removed, along with surrounding
-        ' whitespace, so Parse sees only the XML text.
-        xmlText = xmlText.Replace(ChrW(0), "").Trim()
+        ' whitespace and the byte-order mark that Save writes, so Parse sees only the XML text.
+        xmlText = xmlText.Replace(ChrW(0), "").Trim().TrimStart(ChrW(&HFEFF))
 
         doc = XDocument.Parse(xmlText)
 

@@ -25,14 +25,14 @@ Public Class KtmValidationForm
         Return ClassName & " Validation Form"
     End Function
     Public Function FixNegativeCoords() As Integer
-        ' An element missing one of the attributes raises an error that is skipped, so the loop
-        ' still reaches the remaining elements.
+        ' An element missing one of the attributes is left as it is. Any other error is skipped, so
+        ' the loop still reaches the remaining elements.
         On Error Resume Next
         Dim FixCount As Integer = 0
         ' Checks every element below the tab children, at any depth.
         Dim q = From ke As XElement In XE.Elements("tab").Descendants
         For Each ke As XElement In q
-            If ke.Name <> "mappings" Then
+            If ke.Name <> "mappings" AndAlso ke.Attribute("left") IsNot Nothing AndAlso ke.Attribute("top") IsNot Nothing AndAlso ke.Attribute("width") IsNot Nothing AndAlso ke.Attribute("height") IsNot Nothing Then
                 ' The attribute text is converted to a number for the comparison. Left and top
                 ' below 1, and width and height below 10, are set to 20. Each change counts once,
                 ' so one element can add up to four.
