@@ -10,9 +10,9 @@ Public Class KtmDictionary
     Inherits KtmElement
     Public Property Import() As FileInfo
         Get
-            ' A missing impfile attribute converts to Nothing, which equals "" here. So this
-            ' returns Nothing for a missing or empty impfile, or when dbType is "1".
-            If XE.Attribute("impfile") = "" Or XE.Attribute("dbType") = "1" Then Return Nothing
+            ' A missing impfile attribute converts to Nothing, which CStr compares equal to "". So
+            ' this returns Nothing for a missing or empty impfile, or when dbType is "1".
+            If CStr(XE.Attribute("impfile")) = "" Or XE.Attribute("dbType") = "1" Then Return Nothing
             Return New FileInfo(XE.Attribute("impfile"))
         End Get
         Set(ByVal value As FileInfo)

@@ -9,7 +9,7 @@ Public Class KtmElement
     Protected XE As XElement
     Public Property Name() As String
         Get
-            Return XE.Parent.Attribute("name")
+            Return XE.Attribute("name")
         End Get
         Set(ByVal value As String)
             XE.Attribute("name").Value = value

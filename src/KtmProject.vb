@@ -35,7 +35,7 @@ Public Class KtmProject
         Next
         Dim q2 = From ke As XElement In doc.Element("project").Elements("dtbase")
         For Each ke As XElement In q2
-            Databases.Add(New KtmDictionary(Me, ke))
+            Databases.Add(New KtmDatabase(Me, ke))
         Next
         ' Finds valform elements at any depth, in document order.
         Dim q3 = From ke As XElement In doc.Descendants("valform")
@@ -81,6 +81,12 @@ Public Class KtmProject
             DetailsPane.Controls.Add(tb)
         End If
     End Sub
+    ''' <summary>
+    ''' The project's XML text, shown by Click.
+    ''' </summary>
+    Public Overrides Function ToString() As String
+        Return doc.ToString()
+    End Function
     Public Function CreateTreeNode() As Windows.Forms.TreeNode Implements IDisplayAsNode.CreateTreeNode
         Dim ParentNode As New Windows.Forms.TreeNode(FileName.Name)
         ParentNode.ImageKey = Icon
