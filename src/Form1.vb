@@ -45,7 +45,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Any error jumps to the end of the handler. The text box then keeps its previous content.
+        ' Any error jumps to the end of the handler, where the text box shows its message.
         On Error GoTo nope
         If TheProject IsNot Nothing Then
             Dim r As String = ""
@@ -67,7 +67,9 @@ Public Class Form1
             r &= vbCrLf & "Saved " & TheProject.FileName.FullName & vbCrLf & vbCrLf
             TextBox1.Text = r
         End If
+        Exit Sub
 nope:
+        TextBox1.Text = "Error: " & Err.Description
     End Sub
 
     ''' <summary>

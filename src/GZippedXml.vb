@@ -21,21 +21,25 @@ Public Class GZippedXml
         m_filename = TheFile
         Dim GzFileStream As FileStream = File.OpenRead(FileName.FullName)
         Dim gzipStream As New GZipStream(GzFileStream, CompressionMode.Decompress)
-        ' Read unzipped data from gzipStream.
-        Dim all As Byte() = New Byte() {}
-        ' The returned array is longer than the data read, and its tail is zero bytes.
-        ReadAllBytesFromStream(gzipStream, all)
+        ' The streams are closed even when the file is no gzip or no XML.
+        Try
+            ' Read unzipped data from gzipStream.
+            Dim all As Byte() = New Byte() {}
+            ' The returned array is longer than the data read, and its tail is zero bytes.
+            ReadAllBytesFromStream(gzipStream, all)
 
-        Dim enc As New Text.UTF8Encoding()
-        Dim xmlText As String = enc.GetString(all)
-        ' The zero-byte tail decodes to NUL characters. They are removed, along with surrounding
-        ' whitespace and the byte-order mark that Save writes, so Parse sees only the XML text.
-        xmlText = xmlText.Replace(ChrW(0), "").Trim().TrimStart(ChrW(&HFEFF))
+            Dim enc As New Text.UTF8Encoding()
+            Dim xmlText As String = enc.GetString(all)
+            ' The zero-byte tail decodes to NUL characters. They are removed, along with surrounding
+            ' whitespace and the byte-order mark that Save writes, so Parse sees only the XML text.
+            xmlText = xmlText.Replace(ChrW(0), "").Trim().TrimStart(ChrW(&HFEFF))
 
-        doc = XDocument.Parse(xmlText)
+            doc = XDocument.Parse(xmlText)
 
-        gzipStream.Close()
-        GzFileStream.Close()
+        Finally
+            gzipStream.Close()
+            GzFileStream.Close()
+        End Try
 
     End Sub
     Public Sub Save(Optional ByVal SaveAs As FileInfo = Nothing)

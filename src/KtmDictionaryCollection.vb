@@ -66,13 +66,15 @@ Public Class KtmDictionaryCollection
         Menu.Items.Add(mnuItem)
     End Sub
     ''' <summary>
-    ''' Points every entry's impfile at C:\KTM\ joined with its txtpath, writes whether each target
-    ''' exists to debug output, and then saves the project.
+    ''' Points the impfile of every entry that has an import file at C:\KTM\ joined with its txtpath,
+    ''' writes whether each target exists to debug output, and then saves the project.
     ''' </summary>
     Private Sub clickRemap(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim sender2 As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         Dim dir As String = "C:\KTM\"
         For Each d As KtmDictionary In Me
+            ' An entry without an import file, listed by Click with an empty path, is left as it is.
+            If d.Import Is Nothing Then Continue For
             Dim RelativeTail As String = ""
             RelativeTail = d.txtpath
             Dim q As New FileInfo((dir & RelativeTail))
@@ -86,10 +88,10 @@ Public Class KtmDictionaryCollection
             Debug.Print(bEx & "Dict remapped from " & d.Import.FullName & " to " & q.FullName)
             d.Import = New FileInfo(q.FullName)
             ' A missing imprel attribute reads as Nothing, so only elements that have one get it
-            ' rewritten.
+            ' rewritten, relative from C:\KTM so that a txtpath with subfolders is not repeated.
             If d.ImportRelative IsNot Nothing Then
-                Dim relToKtmDir As String = PathUtil.RelativePathTo(q.DirectoryName, q.Directory.Root.FullName)
-                Dim tailFromKtmDir As String = PathUtil.RelativePathTo(q.Directory.Root.FullName, q.DirectoryName)
+                Dim relToKtmDir As String = PathUtil.RelativePathTo(dir.TrimEnd("\"c), q.Directory.Root.FullName)
+                Dim tailFromKtmDir As String = PathUtil.RelativePathTo(q.Directory.Root.FullName, dir.TrimEnd("\"c))
                 d.ImportRelative = relToKtmDir & tailFromKtmDir & "\" & RelativeTail
             End If
         Next

@@ -40,9 +40,8 @@ Public Class KtmProject
         ' Finds valform elements at any depth, in document order.
         Dim q3 = From ke As XElement In doc.Descendants("valform")
         For Each ke As XElement In q3
-            ' Every valform needs a parent with a name attribute. If it has none, this throws and
-            ' the project fails to load.
-            Dim OnWhat As String = ke.Parent.Attribute("name").Value
+            ' A parent without a name attribute gives Nothing here, as in ClassName.
+            Dim OnWhat As String = ke.Parent.Attribute("name")
             ValidationForms.Add(New KtmValidationForm(Me, ke))
         Next
     End Sub

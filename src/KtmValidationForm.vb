@@ -14,7 +14,7 @@ Public Class KtmValidationForm
     Public ReadOnly Property ClassName() As String
         Get
             ' A missing or empty name is shown as "Base".
-            If XE.Parent.Attribute("name") = "" Then
+            If CStr(XE.Parent.Attribute("name")) = "" Then
                 Return "Base"
             Else
                 Return XE.Parent.Attribute("name")

@@ -7,7 +7,7 @@ Imports System.Reflection
 ''' Forms raises them, through the controls' On... methods.
 ''' </summary>
 Public Class FormTests
-    Private Const InvXml As String = "<project name=""Proj""><class name=""Invoice""><valform><tab><field left=""-5"" top=""3"" width=""2"" height=""50""/><mappings><map x=""1""/></mappings><group left=""0"" top=""0"" width=""0"" height=""0""><field left=""30"" top=""-1"" width=""40"" height=""8""/></group></tab></valform></class><class name=""""><valform><tab><field left=""5"" top=""5"" width=""50"" height=""50""/></tab></valform></class></project>"
+    Private Const InvXml As String = "<project name=""Proj""><class name=""Invoice""><valform><tab><field left=""-5"" top=""3"" width=""2"" height=""50""/><mappings><map x=""1""/></mappings><group left=""0"" top=""0"" width=""0"" height=""0""><field left=""30"" top=""-1"" width=""40"" height=""8""/></group></tab></valform></class><class><valform><tab><field left=""5"" top=""5"" width=""50"" height=""50""/></tab></valform></class></project>"
     Private Const Listed As String = "Loaded the following:" & vbCrLf & "Invoice Validation Form" & vbCrLf & "Base Validation Form" & vbCrLf
 
     Private Shared Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
@@ -81,6 +81,14 @@ Public Class FormTests
                      Select String.Join(",", el.Attribute("left").Value, el.Attribute("top").Value, el.Attribute("width").Value, el.Attribute("height").Value)
         Assert.Equal({"20,3,20,50", "20,20,20,20", "30,20,40,20"}, coords.ToArray())
         Assert.Equal("<map x=""1"" />", tab.Descendants("map").Single().ToString())
+
+        ' A save that fails is reported in the text box.
+        Using f As New Form1()
+            Raise(f, "OnDragDrop", Drop(inv.FullName))
+            inv.Directory.Delete(True)
+            Raise(f.Controls("Button1"), "OnClick", EventArgs.Empty)
+            Assert.StartsWith("Error: ", f.Controls("TextBox1").Text)
+        End Using
     End Sub
 
     <Fact>

@@ -54,14 +54,16 @@ Public Class NodeTests
 
     <Fact>
     Public Sub RemapPointsImportsAtKtmAndSaves()
-        Dim inv As FileInfo = Fpr.Write(DictXml.Replace("<dict name=""Dict3""/>", ""))
+        Dim inv As FileInfo = Fpr.Write(DictXml)
         ClickMenu(New KtmProject(inv).Dictionaries, "Remap No Rel Hardcoded to C:\KTM")
         Dim dicts As KtmDictionary() = New KtmProject(inv).Dictionaries.ToArray()
         ' Here C: is no drive, so the path lies below the working directory, with "/" for "\".
         Assert.EndsWith("C:/KTM/lists/one.txt", dicts(0).Import.FullName.Replace("\", "/"))
         Assert.EndsWith("C:/KTM/two.txt", dicts(1).Import.FullName.Replace("\", "/"))
-        Assert.EndsWith("\lists/one.txt", dicts(0).ImportRelative)
+        ' imprel goes from C:\KTM to the file, naming its subfolder once.
+        Assert.EndsWith("KTM\lists/one.txt", dicts(0).ImportRelative)
         Assert.Null(dicts(1).ImportRelative)
+        Assert.Null(dicts(2).Import)
     End Sub
 
     <Fact>
