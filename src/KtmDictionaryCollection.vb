@@ -70,7 +70,6 @@ Public Class KtmDictionaryCollection
     ''' writes whether each target exists to debug output, and then saves the project.
     ''' </summary>
     Private Sub clickRemap(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim sender2 As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         Dim dir As String = "C:\KTM\"
         For Each d As KtmDictionary In Me
             ' An entry without an import file, listed by Click with an empty path, is left as it is.

@@ -40,21 +40,17 @@ Public Class KtmProject
         ' Finds valform elements at any depth, in document order.
         Dim q3 = From ke As XElement In doc.Descendants("valform")
         For Each ke As XElement In q3
-            ' A parent without a name attribute gives Nothing here, as in ClassName.
-            Dim OnWhat As String = ke.Parent.Attribute("name")
             ValidationForms.Add(New KtmValidationForm(Me, ke))
         Next
     End Sub
 
     Private Sub clickExplore(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim sender2 As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         ' The argument is quoted so paths with spaces select correctly. The .xml copy is written
         ' beside the .fpr.
         Process.Start(Environment.ExpandEnvironmentVariables("%systemroot%\explorer.exe"), "/n,/select,""" & FileName.FullName & """")
         SaveXml()
     End Sub
     Private Sub clickSave(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim sender2 As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         ' Reloads doc from the .xml beside the project, discarding in-memory changes, then
         ' compresses it over the .fpr. The lists built in the constructor still refer to elements
         ' of the previous document.

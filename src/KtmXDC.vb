@@ -14,7 +14,6 @@ Public Class KtmXdc
         MyBase.New(TheFile)
     End Sub
     Private Sub clickExplore(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim sender2 As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         ' The XML is written before Explorer starts, so the file it selects already exists.
         SaveXml()
         ' Selects the name plus ".xml", the default path SaveXml writes to.
