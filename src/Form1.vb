@@ -16,10 +16,9 @@ Public Class Form1
                 ' The extension check ignores case. Dropped files with any other extension are
                 ' skipped without a message.
                 If sInfo.Extension.ToLower = ".fpr" Then
-                    Dim sProject As KtmProject = New KtmProject(sInfo)
                     ' Each .fpr in one drop replaces the previous one, so only the last file stays
                     ' in TheProject and in the text box.
-                    TheProject = sProject
+                    TheProject = New KtmProject(sInfo)
                     Dim q As String = "Loaded the following:" & vbCrLf
                     For Each vf As KtmValidationForm In TheProject.ValidationForms
                         q &= vf.ToString & vbCrLf

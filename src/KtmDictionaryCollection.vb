@@ -74,9 +74,8 @@ Public Class KtmDictionaryCollection
         For Each d As KtmDictionary In Me
             ' An entry without an import file, listed by Click with an empty path, is left as it is.
             If d.Import Is Nothing Then Continue For
-            Dim RelativeTail As String = ""
-            RelativeTail = d.txtpath
-            Dim q As New FileInfo((dir & RelativeTail))
+            Dim RelativeTail As String = d.txtpath
+            Dim q As New FileInfo(dir & RelativeTail)
             Dim bEx As String = ""
             ' A missing target is only reported, and the entry is remapped anyway.
             If Not q.Exists Then
@@ -85,7 +84,7 @@ Public Class KtmDictionaryCollection
                 bEx = "(EXISTS) "
             End If
             Debug.Print(bEx & "Dict remapped from " & d.Import.FullName & " to " & q.FullName)
-            d.Import = New FileInfo(q.FullName)
+            d.Import = q
             ' A missing imprel attribute reads as Nothing, so only elements that have one get it
             ' rewritten, relative from C:\KTM so that a txtpath with subfolders is not repeated.
             If d.ImportRelative IsNot Nothing Then
